@@ -161,10 +161,10 @@ Public Class Form_perlambda
     End Function
 
     ''' <summary>
-    ''' Returns C(i+j, i). Each partial quotient stays whole because a product of i consecutive
-    ''' integers is divisible by i!. Example: binom(2,3) = 4*5/2 = 10.
+    ''' Returns C(i+j, i). After each step binom is C(index, j), so each division is whole and
+    ''' the values stay small. Example: binom(2,3) = 1*4/1*5/2 = 10.
     ''' </summary>
-    Private Function binom(ByVal i As Integer, ByVal j As Integer) As Integer
+    Private Function binom(ByVal i As Integer, ByVal j As Integer) As Long
         Dim index As Integer
         Dim tmp As Integer
         binom = 1
@@ -178,12 +178,8 @@ Public Class Form_perlambda
         End If
 
         For index = j + 1 To i + j
-            binom = binom * index
+            binom = binom * index \ (index - j)
 
-        Next index
-
-        For index = 2 To i
-            binom = binom / index
         Next index
 
 
@@ -211,7 +207,7 @@ Public Class Form_perlambda
         End If
 
         For index = 0 To tmp
-            binom_mod_p = mod_p(binom_mod_p * binom(istructure(index), jstructure(index)))
+            binom_mod_p = mod_p(binom_mod_p * (binom(istructure(index), jstructure(index)) Mod p))
             If binom_mod_p = 0 Then Exit Function
         Next index
 

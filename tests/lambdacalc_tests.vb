@@ -76,6 +76,12 @@ Public Class lambdacalc_tests
             ' 1(1 1 -1) gives (-1 1 1) + (0 2 1) + (0 1 2), and 2(2 0 1) gives 2(0 2 1), which cancels.
             Assert.Equal("1(0 1 2)+1(-1 1 1) [11,2]", click(form, "1(2 -1)", "cmd_diff"))
         End Using
+        Using form As New Form_perlambda()
+            form.p = 11
+            form.Show()
+            ' Of the terms (12-t, t), only t=1 has C(119-10t, t) prime to 11: C(109,1) = 10.
+            Assert.Equal("10(11 1) [239,1]", click(form, "1(12)", "cmd_diff"))
+        End Using
     End Sub
 
     <Fact>
