@@ -187,7 +187,7 @@ Public Class Form_perlambda
 
     ''' <summary>
     ''' Multiplies C(i_d+j_d, i_d) over matching base-p digits. Positions past the shorter expansion
-    ''' would contribute C(d,0) = 1, so they are skipped.
+    ''' would contribute C(d,0) = 1, so they are skipped. A pair with i_d+j_d >= p makes a multiple of p.
     ''' </summary>
     Private Function binom_mod_p(ByRef i As Integer, ByRef j As Integer) As Integer
         Dim istructure() As Integer
@@ -207,6 +207,7 @@ Public Class Form_perlambda
         End If
 
         For index = 0 To tmp
+            If istructure(index) + jstructure(index) >= p Then binom_mod_p = 0 : Exit Function
             binom_mod_p = mod_p(binom_mod_p * (binom(istructure(index), jstructure(index)) Mod p))
             If binom_mod_p = 0 Then Exit Function
         Next index

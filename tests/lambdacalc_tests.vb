@@ -82,6 +82,12 @@ Public Class lambdacalc_tests
             ' Of the terms (12-t, t), only t=1 has C(119-10t, t) prime to 11: C(109,1) = 10.
             Assert.Equal("10(11 1) [239,1]", click(form, "1(12)", "cmd_diff"))
         End Using
+        Using form As New Form_perlambda()
+            form.p = 37
+            form.Show()
+            ' At t=36 the digits 36 and 35 meet; C(71,35) is past a Long, but only its value mod 37 is needed.
+            Assert.Equal("36(37 1) [2735,1]", click(form, "1(38)", "cmd_diff"))
+        End Using
     End Sub
 
     <Fact>
