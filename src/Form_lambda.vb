@@ -32,7 +32,7 @@ Public Class Form_lambda
 
     Private Function is_valid_polynomial(ByRef A() As monomial, ByRef errormsg As String) As Boolean
         'Checks that A is homogeneous in both hom. and top. degree and that no h_{i,j} gets raised to a negative exponent
-        Dim I, J, N As Integer
+        Dim J, N As Integer
         Dim result As Boolean = True
         ' The first monomial sets the expected degrees. The scan stops at the first mismatch and
         ' returns its message.

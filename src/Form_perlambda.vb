@@ -216,7 +216,6 @@ Public Class Form_perlambda
 
     Private Sub compute_differential(ByRef A() As monomial, ByRef dA() As monomial)
         Dim ind_poly As Integer
-        Dim ind_monom As Integer
         Dim ind_gen As Integer
         Dim tmp1 As Integer
         Dim mika1 As monomial
