@@ -217,8 +217,8 @@ Public Class Form_perlambda
     Private Sub compute_differential(ByRef A() As monomial, ByRef dA() As monomial)
         Dim ind_poly As Integer
         Dim ind_gen As Integer
-        Dim tmp1 As Integer
-        Dim mika1 As monomial
+        Dim t As Integer
+        Dim term As monomial
         Dim tmp As Integer
         Dim coeff As Integer
         ReDim dA(0)
@@ -231,38 +231,38 @@ Public Class Form_perlambda
             For ind_gen = 1 To UBound(A(ind_poly).gen)
                 ' One slot longer, because the generator at ind_gen becomes two. Later generators
                 ' shift right by one.
-                ReDim mika1.gen(UBound(A(ind_poly).gen) + 1)
+                ReDim term.gen(UBound(A(ind_poly).gen) + 1)
                 For tmp = 1 To ind_gen - 1
-                    mika1.gen(tmp) = A(ind_poly).gen(tmp)
+                    term.gen(tmp) = A(ind_poly).gen(tmp)
                 Next tmp
 
                 For tmp = ind_gen + 1 To UBound(A(ind_poly).gen)
-                    mika1.gen(tmp + 1) = A(ind_poly).gen(tmp)
+                    term.gen(tmp + 1) = A(ind_poly).gen(tmp)
                 Next tmp
 
 
                 If A(ind_poly).gen(ind_gen) > 0 Then
                     ' Example, p=3 and generator 2: t runs to 1, and binom_mod_p(1,0) = 1, so d of
                     ' 1(2) gives 1(1 1). The degree drops from 7 to 6.
-                    For tmp1 = 1 To Int(((p - 1) * A(ind_poly).gen(ind_gen) - 1) / p)
-                        tmp = binom_mod_p(tmp1, ((p - 1) * A(ind_poly).gen(ind_gen) - p * tmp1 - 1))
+                    For t = 1 To Int(((p - 1) * A(ind_poly).gen(ind_gen) - 1) / p)
+                        tmp = binom_mod_p(t, ((p - 1) * A(ind_poly).gen(ind_gen) - p * t - 1))
                         If tmp <> 0 Then
-                            mika1.gen(0) = mod_p(tmp * coeff * ((-1) ^ (tmp1 + 1)))
-                            mika1.gen(ind_gen) = A(ind_poly).gen(ind_gen) - tmp1
-                            mika1.gen(ind_gen + 1) = tmp1
-                            Call add_monomial(dA, mika1)
+                            term.gen(0) = mod_p(tmp * coeff * ((-1) ^ (t + 1)))
+                            term.gen(ind_gen) = A(ind_poly).gen(ind_gen) - t
+                            term.gen(ind_gen + 1) = t
+                            Call add_monomial(dA, term)
                         End If
-                    Next tmp1
+                    Next t
                     coeff = mod_p(-coeff)
 
 
                 ElseIf A(ind_poly).gen(ind_gen) < 0 Then
-                    mika1.gen(0) = coeff
-                    mika1.gen(ind_gen) = A(ind_poly).gen(ind_gen) + 1
+                    term.gen(0) = coeff
+                    term.gen(ind_gen) = A(ind_poly).gen(ind_gen) + 1
                     ' Example, p=3: -2 becomes the pair (-1, 3).
-                    mika1.gen(ind_gen + 1) = p ^ (-A(ind_poly).gen(ind_gen) - 1)
+                    term.gen(ind_gen + 1) = p ^ (-A(ind_poly).gen(ind_gen) - 1)
 
-                    Call add_monomial(dA, mika1)
+                    Call add_monomial(dA, term)
                 End If
 
             Next ind_gen
