@@ -469,7 +469,7 @@ Public Class Form_perlambda
         Dim dim_a As Integer
         Dim mnk As Integer
         Dim mk As Integer
-        Dim result As Integer
+        Dim ind As Integer
         Dim index As Integer
         Dim tmp As Integer
         Dim tmp_a() As monomial
@@ -488,13 +488,13 @@ start:
                 For index = 2 To dim_a
                     If Not (admissible(A(i).gen(index - 1), A(i).gen(index))) Then
 
-                        For result = 1 To index - 2
-                            tmp_m.gen(result) = A(i).gen(result)
-                        Next result
+                        For ind = 1 To index - 2
+                            tmp_m.gen(ind) = A(i).gen(ind)
+                        Next ind
 
-                        For result = index + 1 To dim_a
-                            tmp_m.gen(result) = A(i).gen(result)
-                        Next result
+                        For ind = index + 1 To dim_a
+                            tmp_m.gen(ind) = A(i).gen(ind)
+                        Next ind
 
                         ' Read before remove_monomial, which overwrites A(i) with the next term.
                         mnk = A(i).gen(index - 1)
@@ -507,12 +507,12 @@ start:
                         Call compute_relation(mnk, mk, tmp_a)
 
                         'place all monomials from the relation into A
-                        For result = 1 To UBound(tmp_a)
-                            tmp_m.gen(index - 1) = tmp_a(result).gen(1)
-                            tmp_m.gen(index) = tmp_a(result).gen(2)
-                            tmp_m.gen(0) = mod_p(tmp_a(result).gen(0) * tmp)
+                        For ind = 1 To UBound(tmp_a)
+                            tmp_m.gen(index - 1) = tmp_a(ind).gen(1)
+                            tmp_m.gen(index) = tmp_a(ind).gen(2)
+                            tmp_m.gen(0) = mod_p(tmp_a(ind).gen(0) * tmp)
                             Call add_monomial(A, tmp_m)
-                        Next result
+                        Next ind
 
                         'relation has been done
                         GoTo start
